@@ -1,0 +1,1 @@
+<%@ Application Language="C#" CodeBehind="Global.asax.vb" Inherits="knowYourSpacialty.Global_asax" %>

@@ -1,0 +1,4 @@
+Public Class Site
+    Inherits System.Web.UI.MasterPage
+
+End Class
