@@ -85,9 +85,10 @@ Public Class Fourms
                 SqlCommand.ExecuteNonQuery()
                 SqlCommand.Cancel()
                 SqlCommand.Dispose()
-                ' Session("Fourms") was built in Page_Load before this insert, so the new comment
-                ' appears only on a later load.
                 TxtComment.Text = ""
+                ' Session("Fourms") was built in Page_Load before this insert: load the page again
+                ' so the list shows the new comment.
+                Response.Redirect("Fourms.aspx")
             Else
                 Dim Label1 As Label
                 Label1 = Master.FindControl("Label1")

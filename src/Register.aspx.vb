@@ -26,13 +26,12 @@ Public Class Register
         ' False makes this a session cookie that ends when the browser closes.
         FormsAuthentication.SetAuthCookie(RegisterUser.UserName, False)
 
+        ' The student row is always saved; a user who arrived with a local ReturnUrl then goes
+        ' there, any other to the survey's start page.
+        SaveUserData()
         Dim continueUrl As String = RegisterUser.ContinueDestinationPageUrl
-        ' The student row is only saved and sent to the survey when there is no continue URL. A
-        ' user who arrived with a local ReturnUrl is redirected there without SaveUserData
-        ' running.
         If String.IsNullOrEmpty(continueUrl) Then
-            SaveUserData()
-            continueUrl = "~/SurveyIntro.aspx"
+            continueUrl = "~/surveyPage.aspx"
         End If
         ' Redirect ends the response, so no code after it runs.
         Response.Redirect(continueUrl)
@@ -72,10 +71,12 @@ Public Class Register
         Session("WorkLifeMath") = TxtWorkLifeMath.Text
         Session("WorkLifeSci") = TxtWorkLifeSci.Text
         Session("WorkLifeArabic") = TxtWorkLifeArabic.Text
-        MsgBox(Membership.GetUser.UserName.ToString)
-        If Membership.GetUser.ProviderUserKey.ToString IsNot Nothing Then
-            Session("UserID") = Membership.GetUser.ProviderUserKey.ToString
-            SqlConn = New SqlClient.SqlConnection("Data Source=.;AttachDbFilename=|DataDirectory|\StudentMultipleIntellegance.mdf;Integrated Security=True;Connect Timeout=100;User Instance=True")
+        Session("UserName") = RegisterUser.UserName
+        Session("Password") = RegisterUser.Password
+        Session("Email") = RegisterUser.Email
+        If Membership.GetUser(RegisterUser.UserName).ProviderUserKey.ToString IsNot Nothing Then
+            Session("UserID") = Membership.GetUser(RegisterUser.UserName).ProviderUserKey.ToString
+            SqlConn = New SqlClient.SqlConnection(Session("Connection"))
             SqlConn.Open()
             ' Each column in this list must pair with the same-named parameter in the VALUES list.
             ' Parameters are bound by name, not position.
@@ -144,14 +145,12 @@ Public Class Register
             SqlCommand.Parameters.AddWithValue("@WorkLifeArabic", If(Session("WorkLifeArabic"), DBNull.Value))
             SqlCommand.Parameters.AddWithValue("@WorkLifeMath", If(Session("WorkLifeMath"), DBNull.Value))
             SqlCommand.Parameters.AddWithValue("@WorkLifeSci", If(Session("WorkLifeSci"), DBNull.Value))
-            ' These three keys are not set in this method, so they are written as empty strings
-            ' unless the session already holds them.
+            ' These three keys come from the wizard, set above.
             SqlCommand.Parameters.AddWithValue("@UserName", If(Session("UserName"), ""))
             SqlCommand.Parameters.AddWithValue("@Password", If(Session("Password"), ""))
             SqlCommand.Parameters.AddWithValue("@Email", If(Session("Email"), ""))
             Dim retVal As Integer
             retVal = SqlCommand.ExecuteNonQuery
-            MsgBox(retVal)
             SqlCommand.Cancel()
             SqlCommand.Dispose()
             SqlConn.Close()

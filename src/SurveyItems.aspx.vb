@@ -55,10 +55,6 @@ Public Class SurveyItems
         Sql_SurveyItemsDataAdapter.SelectCommand = SqlCommand
         Sql_SurveyItemsDataAdapter.Fill(Sql_SurveyItemsDataTable)
 
-        ' When the shown item is the last one, the number moves past ItemCount so the results
-        ' branch below runs in this same request.
-        If Session.Item("ItemCount") = Session.Item("ItemNo") Then Session.Contents("ItemNo") = Session.Item("ItemNo") + 1
-
         If Session.Item("ItemCount") < Session.Item("ItemNo") Then
             SqlQuery = "SELECT * FROM SurveyItemsResponse where (StudentCode = @StudentCode)"
             SqlCommand.CommandText = SqlQuery
@@ -202,6 +198,8 @@ Public Class SurveyItems
         Catch ex As Exception
             ShowPanel("Label1", "Panel5", "Button1")
         End Try
+        ' Past the last item, the page loads again so Page_Load shows the result.
+        If IntItemCount < Session.Item("ItemNo") Then Response.Redirect("SurveyItems.aspx")
     End Sub
     Public Sub ShowPanel(ByVal StrTargetControlID As String, ByVal StrPopupControlID As String, ByVal StrOkControlID As String)
         ' FindControl returns Nothing when the master page has no "mdlpopup", and the With block
@@ -240,11 +238,14 @@ Public Class SurveyItems
             SqlDataReader.Close()
 
         End If
-        ' Domain codes 1, 2 and 4 must match SurveyDmain.DomainID for the joins below.
+        ' Domain codes 1 to 4 must match SurveyDmain.DomainID for the joins below.
         SqlQuery = "Insert into StudentResult (StudentCode, Domain_code, Domain_Result) Values (" & StudentCode & ",1," & IntLingA & ")"
         InsertResult(SqlQuery)
 
         SqlQuery = "Insert into StudentResult (StudentCode, Domain_code, Domain_Result) Values (" & StudentCode & ",2," & IntLogicA & ")"
+        InsertResult(SqlQuery)
+
+        SqlQuery = "Insert into StudentResult (StudentCode, Domain_code, Domain_Result) Values (" & StudentCode & ",3," & IntVisualA & ")"
         InsertResult(SqlQuery)
 
         SqlQuery = "Insert into StudentResult (StudentCode, Domain_code, Domain_Result) Values (" & StudentCode & ",4," & IntNaturalA & ")"
@@ -339,7 +340,7 @@ Public Class SurveyItems
         SqlCommand.Cancel()
         SqlCommand.Dispose()
 
-        If Session("ItemCount") > Session("ItemNo") Then
+        If Session("ItemCount") < Session("ItemNo") Then
             Session("ItemFinished") = "Finished"
             ShowPanel("LblResult", "PnlResult", "BtnResultOk")
         End If

@@ -34,7 +34,7 @@ Public Class WebForm1
             ' Stored unconverted, as the reader's count object.
             Session("ItemCount") = SqlDataReader("RCount")
         End If
-        Session("ItemNo") = 22
+        Session("ItemNo") = 1
         SqlDataReader.Close()
         SqlDataReader.Dispose()
         SqlCommand.Cancel()
@@ -43,7 +43,7 @@ Public Class WebForm1
 
         ' Redirect ends the response by aborting the thread, so the reader and connection must be
         ' closed before this line.
-        Response.Redirect("Surveyitems.aspx")
+        Response.Redirect("SurveyItems.aspx")
 
 
     End Sub

@@ -1,7 +1,7 @@
 -- The membership users table that Mono's SQLite membership provider reads and writes; start.sh
 -- creates aspnetdb.sqlite from it.
 CREATE TABLE Users (
-    pId CHAR(36) NOT NULL PRIMARY KEY,
+    pId UNIQUEIDENTIFIER NOT NULL PRIMARY KEY,
     Username VARCHAR(255) NOT NULL,
     ApplicationName VARCHAR(255) NOT NULL,
     Email VARCHAR(128) NOT NULL,

@@ -1,0 +1,1 @@
+<%@ Page Language="C#" AutoEventWireup="false" CodeBehind="SaveData.aspx.vb" Inherits="knowYourSpacialty.SaveData" %>
