@@ -48,7 +48,7 @@
             <asp:CompareValidator ID="CompareValidator1" runat="server" ControlToValidate="TxtRe_EnterPassword" ControlToCompare="TxtPassword" ErrorMessage="كلمتا السر غير متطابقتين" ForeColor="Red" />
         </td></tr>
         <tr><td></td><td>
-            <asp:ImageButton ID="ImageButton1" runat="server" ImageUrl="~/blank.gif" AlternateText="تسجيل" BorderStyle="Solid" Width="80" Height="24" />
+            <asp:ImageButton ID="ImageButton1" runat="server" ImageUrl="~/blank.gif" OnClientClick="return Page_ClientValidate('');" AlternateText="تسجيل" BorderStyle="Solid" Width="80" Height="24" />
             <asp:ImageButton ID="ImageButton2" runat="server" ImageUrl="~/blank.gif" AlternateText="إلغاء" BorderStyle="Solid" Width="80" Height="24" CausesValidation="false" />
         </td></tr>
     </table>
