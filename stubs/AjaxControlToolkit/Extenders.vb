@@ -6,7 +6,8 @@ Imports System.Web.UI.WebControls
 Namespace AjaxControlToolkit
 
     ''' <summary>
-    ''' What the three extenders share: the id of the control they act on, found beside them.
+    ''' What the three extenders share: the id of the control they act on, found in their naming
+    ''' container.
     ''' </summary>
     Public MustInherit Class ExtenderControlBase
         Inherits Control
@@ -14,13 +15,7 @@ Namespace AjaxControlToolkit
         Public Property TargetControlID As String
 
         Protected Function FindNear(ByVal id As String) As Control
-            Dim container As Control = NamingContainer
-            Do While container IsNot Nothing
-                Dim found As Control = container.FindControl(id)
-                If found IsNot Nothing Then Return found
-                container = container.NamingContainer
-            Loop
-            Return Nothing
+            Return NamingContainer.FindControl(id)
         End Function
     End Class
 
