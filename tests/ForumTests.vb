@@ -38,4 +38,13 @@ Public Class ForumTests
         Assert.Contains("لم يتم أدخال تعليقك لعدم كتابة أى تعليق", b.Popup("Panel8"))
         Assert.Null(b.Popup("Panel5"))
     End Sub
+
+    <Fact>
+    Public Sub GuestsCommentShowsTheErrorPopupAndIsNotListed()
+        Dim b As New Browser()
+        Dim comment As String = "تعليق " & NewUserName()
+        Save(b, comment)
+        Assert.Contains("حدث خطأ، أعد المحاولة", b.Popup("Panel5"))
+        Assert.DoesNotContain(comment, b.Open("Fourms.aspx"))
+    End Sub
 End Class

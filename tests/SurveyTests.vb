@@ -12,6 +12,16 @@ Public Class SurveyTests
     End Sub
 
     <Fact>
+    Public Sub GuestsFirstAnswerShowsTheErrorPopupAndTheFirstItemStays()
+        Dim b As New Browser()
+        b.Open("surveyPage.aspx")
+        b.Post(Browser.Content & "BtnStart", "ابدأ المقياس")
+        b.Post(Browser.Content & "BtnStart", "x")
+        Assert.Contains("حدث خطأ، أعد المحاولة", b.Popup("Panel5"))
+        Assert.Contains(">أحب قراءة الكتب والقصص<", b.Page)
+    End Sub
+
+    <Fact>
     Public Sub ResultNamesTheStrongestIntelligenceItsShareAndTraitsThenTheOthers()
         Dim result As String = TakeSurvey(NewStudent(2), Function(item) If(item <= 3, "BtnStart", "BtnStart1"))
         Assert.Contains("أعلى الذكاءات لديك هو الذكاء اللغوى والتخصص الذى يتناسب معه هو أدبى بنسبة 50%", result)
