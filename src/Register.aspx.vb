@@ -151,6 +151,11 @@ Public Class Register
             SqlCommand.Parameters.AddWithValue("@Email", If(Session("Email"), ""))
             Dim retVal As Integer
             retVal = SqlCommand.ExecuteNonQuery
+            ' Logs the new student in, as about.aspx does: the row just saved is the one with this
+            ' membership key, still bound as @UserID.
+            SqlQuery = "SELECT StudentCode FROM StudentID WHERE (UserID = @UserID)"
+            SqlCommand.CommandText = SqlQuery
+            Session("StudentCode") = SqlCommand.ExecuteScalar
             SqlCommand.Cancel()
             SqlCommand.Dispose()
             SqlConn.Close()

@@ -53,17 +53,21 @@ Public Class RegistrationTests
     Private Function RegisterWithWizard(ByVal b As Browser, ByVal path As String, ByVal user As String, ByVal password As String) As String
         b.Open(path)
         Return b.Post(C & "CobMudCode", "2", C & "CobIdaraCode", "21", C & "CobSchoolCode", "2101", C & "TxtName", "على " & user,
-                      C & "SpecialEdu", "RbtSpecialEdu1", Wizard & "UserName", user, Wizard & "Password", password,
+                      C & "SpecialEdu", "RbtSpecialEdu2", Wizard & "UserName", user, Wizard & "Password", password,
                       Wizard & "ConfirmPassword", password, Wizard & "Email", user & "@example.com",
                       C & "RegisterUser$CustomNavigationTemplateContainerID0$StepNextButtonButton", "x")
     End Function
 
     <Fact>
-    Public Sub WizardSavesTheStudentAndGoesToTheSurvey()
+    Public Sub WizardSavesAndLogsInTheStudentAndTheSurveyWorksAtOnce()
         Dim b As New Browser()
         Dim user As String = NewUserName()
         RegisterWithWizard(b, "Register.aspx", user, "pass123")
         Assert.Equal("/surveyPage.aspx", b.Url)
+        Dim result As String = TakeSurvey(b, Function(item) If(item >= 4 AndAlso item <= 6, "BtnStart", "BtnStart1"))
+        Assert.Contains("عزيزى على " & user & " ", result)
+        Assert.Contains("هو الذكاء المنطقى الرياضى والتخصص الذى يتناسب معه هو علمى رياضة بنسبة 50%", result)
+        Assert.Contains("وهذا يتفق مع التخصص الذى تريد أن تلتحق به وهو علمى رياضة", result)
         Assert.Contains("مرحبا على " & user, LogIn(New Browser(), user, "pass123"))
     End Sub
 
