@@ -121,4 +121,9 @@ Public Class Fourms
         End With
     End Sub
 
+    Private Sub Fourms_Unload(sender As Object, e As EventArgs) Handles Me.Unload
+        ' Closes the connection that Page_Load opened, after the handlers and any redirect.
+        If SqlConn IsNot Nothing Then SqlConn.Close()
+    End Sub
+
 End Class

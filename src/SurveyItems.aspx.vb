@@ -29,7 +29,7 @@ Public Class SurveyItems
             ShowPanel("Label1", "Panel5", "Button1")
         End If
         ' The connection is opened on each request and used by every handler of that request.
-        ' Button clicks run after Page_Load, so they find it open.
+        ' Button clicks run after Page_Load, so they find it open; Unload closes it.
         SqlConn = New SqlConnection(CType(Session("Connection"), String))
         SqlConn.Open()
 
@@ -352,5 +352,6 @@ Public Class SurveyItems
     End Sub
 
     Private Sub SurveyItems_Unload(sender As Object, e As EventArgs) Handles Me.Unload
+        If SqlConn IsNot Nothing Then SqlConn.Close()
     End Sub
 End Class

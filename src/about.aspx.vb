@@ -117,6 +117,9 @@ Public Class About
                 Session("UserName") = SqlDataReader.Item("UserName")
                 Session("Password") = SqlDataReader.Item("Password")
                 Session("StudentCode") = SqlDataReader.Item("StudentCode")
+                ' Redirect ends the response by aborting the thread, so close them first.
+                SqlDataReader.Close()
+                SqlConn.Close()
                 Response.Redirect("mainpage.aspx")
 
             End If
