@@ -36,7 +36,8 @@ Public Class _Default
         Session("MathDegree") = TxtMathDegree.Text
         Session("SciDegree") = TxtSciDegree.Text
         Session("EngDegree") = TxtEngDegree.Text
-        Session("SocialDegree") = TxtSciDegree.Text
+        ' The form has no social studies grade box.
+        Session("SocialDegree") = DBNull.Value
 
         Session("DiffMath") = TxtDiffMath.Text
         Session("DiffSci") = TxtDiffSci.Text

@@ -64,7 +64,8 @@ Public Class Register
         Session("MathDegree") = TxtMathDegree.Text
         Session("SciDegree") = TxtSciDegree.Text
         Session("EngDegree") = TxtEngDegree.Text
-        Session("SocialDegree") = TxtSciDegree.Text
+        ' The form has no social studies grade box.
+        Session("SocialDegree") = DBNull.Value
         Session("DiffMath") = TxtDiffMath.Text
         Session("DiffSci") = TxtDiffSci.Text
         Session("DiffArabic") = TxtDiffArabic.Text
