@@ -48,7 +48,7 @@ Public Class _Default
         Session("WorkLifeArabic") = TxtWorkLifeArabic.Text
 
         Session("UserName") = TxtUserName.Text
-        Session("Password") = TxtPassword.Text
+        Session("Password") = HashPassword(TxtPassword.Text)
         Session("Email") = TxtEMail.Text
 
         ' Redirect ends this response, so it must stay the last step.

@@ -40,17 +40,21 @@ Partial Public Class intro
 
             SqlConn = New SqlConnection(Session("Connection"))
             SqlConn.Open()
-            SqlQuery = "SELECT UserName, Password, StudentName, StudentCode FROM StudentID WHERE (UserName = @UserName and Password = @Password)"
+            ' Passwords are stored as salted hashes: the row is the one of this user name whose hash the
+            ' typed password matches.
+            SqlQuery = "SELECT UserName, Password, StudentName, StudentCode FROM StudentID WHERE (UserName = @UserName)"
 
             SqlCommand = New SqlCommand()
             SqlCommand.Connection = SqlConn
             SqlCommand.CommandText = SqlQuery
             SqlCommand.Parameters.AddWithValue("@UserName", TxtUserName.Text.ToString())
-            SqlCommand.Parameters.AddWithValue("@Password", TxtPassword.Text.ToString())
             SqlDataReader = SqlCommand.ExecuteReader()
+            Dim Matched As Boolean = False
+            While Not Matched AndAlso SqlDataReader.Read()
+                Matched = PasswordMatches(TxtPassword.Text, SqlDataReader("Password").ToString)
+            End While
 
-            If (SqlDataReader.HasRows) Then
-                SqlDataReader.Read()
+            If (Matched) Then
 
                 'declare the sessions
                 Session("StudentName") = SqlDataReader("StudentName")

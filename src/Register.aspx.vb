@@ -73,7 +73,7 @@ Public Class Register
         Session("WorkLifeSci") = TxtWorkLifeSci.Text
         Session("WorkLifeArabic") = TxtWorkLifeArabic.Text
         Session("UserName") = RegisterUser.UserName
-        Session("Password") = RegisterUser.Password
+        Session("Password") = HashPassword(RegisterUser.Password)
         Session("Email") = RegisterUser.Email
         If Membership.GetUser(RegisterUser.UserName).ProviderUserKey.ToString IsNot Nothing Then
             Session("UserID") = Membership.GetUser(RegisterUser.UserName).ProviderUserKey.ToString

@@ -99,8 +99,10 @@ Public Class About
             SqlCommand.Parameters.AddWithValue("@SchoolName", Me.CobSchoolCode.SelectedItem.Text.ToString)
             SqlCommand.Parameters.AddWithValue("@IdaraName", Me.CobIdaraCode.SelectedItem.Text.ToString)
             SqlCommand.Parameters.AddWithValue("@UserName", Me.TxtUserName.Text.ToString)
-            SqlCommand.Parameters.AddWithValue("@Password", Me.TxtPassword.Text.ToString)
-            SqlCommand.Parameters.AddWithValue("@RePassword", Me.TxtRe_EnterPassword.Text.ToString)
+            ' Only salted hashes are stored; the log-in below looks for this same hash.
+            Dim StrPasswordHash As String = HashPassword(Me.TxtPassword.Text.ToString)
+            SqlCommand.Parameters.AddWithValue("@Password", StrPasswordHash)
+            SqlCommand.Parameters.AddWithValue("@RePassword", HashPassword(Me.TxtRe_EnterPassword.Text.ToString))
             SqlCommand.Parameters.AddWithValue("@Email", Me.TxtEMail.Text.ToString)
             Dim RowEffected As Integer = SqlCommand.ExecuteNonQuery()
 
@@ -109,7 +111,7 @@ Public Class About
             SqlCommand.Connection = SqlConn
             SqlCommand.CommandText = SqlQuery
             SqlCommand.Parameters.AddWithValue("@UserName", TxtUserName.Text.ToString)
-            SqlCommand.Parameters.AddWithValue("@Password", TxtPassword.Text.ToString)
+            SqlCommand.Parameters.AddWithValue("@Password", StrPasswordHash)
             SqlDataReader = SqlCommand.ExecuteReader
             If SqlDataReader.HasRows = True Then
                 SqlDataReader.Read()

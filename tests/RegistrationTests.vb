@@ -12,6 +12,8 @@ Public Class RegistrationTests
         RegisterOnAbout(b, "سارة " & user, user, "pw1", 2)
         Assert.Equal("/mainpage.aspx", b.Url)
         Assert.Contains("مرحبا سارة " & user, b.Page)
+        Assert.NotEqual("pw1", Stored(user, "Password"))
+        Assert.NotEqual("pw1", Stored(user, "RePassword"))
     End Sub
 
     <Fact>
@@ -42,18 +44,21 @@ Public Class RegistrationTests
         b.Open("Default.aspx")
         b.Post("__EVENTTARGET", C & "CobMudCode", C & "CobMudCode", "2")
         b.Post(C & "CobMudCode", "2", C & "CobIdaraCode", "21", C & "CobSchoolCode", "2101", C & "TxtName", "منى " & user,
-               C & "TxtEMail", "m@example.com", C & "SpecialEdu", "RbtSpecialEdu3", C & "TxtArabicDegree", "90",
+               C & "TxtEMail", "m@example.com", C & "SpecialEdu", "RbtSpecialEdu3", C & "TxtArabicDegree", "90", C & "TxtSciDegree", "80",
                C & "TxtUserName", user, C & "TxtPassword", "pw2", C & "TxtRe_EnterPassword", "pw2",
                C & "ImageButton1.x", "5", C & "ImageButton1.y", "5")
         Assert.Equal("/mainpage.aspx", b.Url)
         Assert.Contains("مرحبا منى " & user, b.Page)
         Assert.Contains("مرحبا منى " & user, LogIn(New Browser(), user, "pw2"))
+        Assert.NotEqual("pw2", Stored(user, "Password"))
+        Assert.Equal("80", CStr(Stored(user, "SciDegree")))
+        Assert.Equal(DBNull.Value, Stored(user, "SocialDegree"))
     End Sub
 
     Private Function RegisterWithWizard(ByVal b As Browser, ByVal path As String, ByVal user As String, ByVal password As String) As String
         b.Open(path)
         Return b.Post(C & "CobMudCode", "2", C & "CobIdaraCode", "21", C & "CobSchoolCode", "2101", C & "TxtName", "على " & user,
-                      C & "SpecialEdu", "RbtSpecialEdu2", Wizard & "UserName", user, Wizard & "Password", password,
+                      C & "SpecialEdu", "RbtSpecialEdu2", C & "TxtSciDegree", "70", Wizard & "UserName", user, Wizard & "Password", password,
                       Wizard & "ConfirmPassword", password, Wizard & "Email", user & "@example.com",
                       C & "RegisterUser$CustomNavigationTemplateContainerID0$StepNextButtonButton", "x")
     End Function
@@ -69,6 +74,8 @@ Public Class RegistrationTests
         Assert.Contains("هو الذكاء المنطقى الرياضى والتخصص الذى يتناسب معه هو علمى رياضة بنسبة 50%", result)
         Assert.Contains("وهذا يتفق مع التخصص الذى تريد أن تلتحق به وهو علمى رياضة", result)
         Assert.Contains("مرحبا على " & user, LogIn(New Browser(), user, "pass123"))
+        Assert.NotEqual("pass123", Stored(user, "Password"))
+        Assert.Equal(DBNull.Value, Stored(user, "SocialDegree"))
     End Sub
 
     <Fact>

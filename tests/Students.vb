@@ -18,6 +18,17 @@ Public Module Students
                       C & "TxtPassword", password, C & "TxtRe_EnterPassword", password, C & "Submit2", "تسجيل")
     End Function
 
+    ''' <summary>A column of the newest StudentID row of a user name, read from the site's SQLite file.</summary>
+    Public Function Stored(ByVal user As String, ByVal column As String) As Object
+        Dim file As String = IO.Path.Combine(AppContext.BaseDirectory, "../../../../src/App_Data/StudentMultipleIntellegance.db")
+        Using db As New Microsoft.Data.Sqlite.SqliteConnection("Data Source=" & file & ";Mode=ReadOnly")
+            db.Open()
+            Dim command As New Microsoft.Data.Sqlite.SqliteCommand("SELECT " & column & " FROM StudentID WHERE UserName = $user ORDER BY StudentCode DESC", db)
+            command.Parameters.AddWithValue("$user", user)
+            Return command.ExecuteScalar()
+        End Using
+    End Function
+
     Public Function LogIn(ByVal b As Browser, ByVal user As String, ByVal password As String) As String
         b.Open("mainpage.aspx")
         Return b.Post("ctl00$TxtUserName", user, "ctl00$TxtPassword", password, "ctl00$BtnLogin", "دخول")
