@@ -1,7 +1,7 @@
 Imports System.Text.RegularExpressions
 Imports Xunit
 
-''' <summary>J8: the forum on Fourms.aspx.</summary>
+''' <summary>The forum on Fourms.aspx.</summary>
 Public Class ForumTests
     Private Function Save(ByVal b As Browser, ByVal comment As String) As String
         b.Open("Fourms.aspx")

@@ -1,6 +1,6 @@
 Imports Xunit
 
-''' <summary>J1 and J9: the home page and the intelligence pages as a new visitor sees them.</summary>
+''' <summary>The home page and the intelligence pages as a new visitor sees them.</summary>
 Public Class HomeTests
     <Fact>
     Public Sub NewVisitorIsCalledGuest()

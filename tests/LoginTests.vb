@@ -1,6 +1,6 @@
 Imports Xunit
 
-''' <summary>J2: the log-in box on Intro.master.</summary>
+''' <summary>The log-in box on Intro.master.</summary>
 Public Class LoginTests
     <Fact>
     Public Sub RightPairShowsTheStudentOnMainpage()

@@ -1,6 +1,6 @@
 Imports Xunit
 
-''' <summary>J3, J4 and J5: the three registration forms.</summary>
+''' <summary>The three registration forms.</summary>
 Public Class RegistrationTests
     Private Const C As String = Browser.Content
     Private Const Wizard As String = C & "RegisterUser$ctl02$"

@@ -1,6 +1,6 @@
 Imports Xunit
 
-''' <summary>J6 and J7: starting and taking the survey; 12 items, 3 a domain (SurveyItem's seed rows).</summary>
+''' <summary>Starting and taking the survey; 12 items, 3 a domain (SurveyItem's seed rows).</summary>
 Public Class SurveyTests
     <Fact>
     Public Sub StartOpensTheFirstItem()
