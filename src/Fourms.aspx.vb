@@ -55,18 +55,15 @@ Public Class Fourms
         If Sql_CommuntyDataTable.Rows.Count <> 0 Then
             Session("Fourms") = ""
             Dim datarow As DataRow
-            Dim RowCount As Integer = 0
             For Each datarow In Sql_CommuntyDataTable.Rows
                 Session("Fourms") = Session("Fourms") & "<table style='width:650px; border-color:#CCCCCC; border-width:1; border-style:solid;' >"
                 Session("Fourms") = Session("Fourms") & "<tr>"
                 Session("Fourms") = Session("Fourms") & " <td rowspan =3 >  </td>"
                 ' Each field is HTML-encoded because it is concatenated straight into markup.
-                Session("Fourms") = Session("Fourms") & "<td style= text-align:right;'> <p>" & Server.HtmlEncode(Convert.ToString(Sql_CommuntyDataTable.Rows(RowCount).Item("StudentName"))) & "</p></td>"
-                Session("Fourms") = Session("Fourms") & "<td style= text-align:left;'>  <p>" & Server.HtmlEncode(Convert.ToString(Sql_CommuntyDataTable.Rows(RowCount).Item("CommentDate"))) & "</p></td></tr>"
-                Session("Fourms") = Session("Fourms") & "<tr><td  colspan=2 style='width:650px; text-align:right;'> <p>" & Server.HtmlEncode(Convert.ToString(Sql_CommuntyDataTable.Rows(RowCount).Item("Comment"))) & "</p></td>"
+                Session("Fourms") = Session("Fourms") & "<td style= text-align:right;'> <p>" & Server.HtmlEncode(Convert.ToString(datarow.Item("StudentName"))) & "</p></td>"
+                Session("Fourms") = Session("Fourms") & "<td style= text-align:left;'>  <p>" & Server.HtmlEncode(Convert.ToString(datarow.Item("CommentDate"))) & "</p></td></tr>"
+                Session("Fourms") = Session("Fourms") & "<tr><td  colspan=2 style='width:650px; text-align:right;'> <p>" & Server.HtmlEncode(Convert.ToString(datarow.Item("Comment"))) & "</p></td>"
                 Session("Fourms") = Session("Fourms") & "</tr></table><br/>"
-                ' RowCount points at the same row as datarow.
-                RowCount = RowCount + 1
             Next
         End If
     End Sub

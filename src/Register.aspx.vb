@@ -150,8 +150,7 @@ Public Class Register
             SqlCommand.Parameters.AddWithValue("@UserName", If(Session("UserName"), ""))
             SqlCommand.Parameters.AddWithValue("@Password", If(Session("Password"), ""))
             SqlCommand.Parameters.AddWithValue("@Email", If(Session("Email"), ""))
-            Dim retVal As Integer
-            retVal = SqlCommand.ExecuteNonQuery
+            SqlCommand.ExecuteNonQuery()
             ' Logs the new student in, as about.aspx does: the row just saved is the one with this
             ' membership key, still bound as @UserID.
             SqlQuery = "SELECT StudentCode FROM StudentID WHERE (UserID = @UserID)"

@@ -104,7 +104,7 @@ Public Class About
             SqlCommand.Parameters.AddWithValue("@Password", StrPasswordHash)
             SqlCommand.Parameters.AddWithValue("@RePassword", HashPassword(Me.TxtRe_EnterPassword.Text.ToString))
             SqlCommand.Parameters.AddWithValue("@Email", Me.TxtEMail.Text.ToString)
-            Dim RowEffected As Integer = SqlCommand.ExecuteNonQuery()
+            SqlCommand.ExecuteNonQuery()
 
             SqlQuery = "SELECT UserName, Password, StudentName, StudentCode FROM StudentID WHERE (UserName = @UserName and Password = @Password)"
             SqlCommand = New SqlCommand
