@@ -10,14 +10,14 @@ Public Class _Default
         ' Each list must have an item selected. With an empty list, SelectedItem is Nothing and
         ' reading it throws.
         Session("MudCode") = CobMudCode.SelectedItem.Value
-        Session("MudName") = CobMudCode.SelectedItem.Text.ToString
+        Session("MudName") = CobMudCode.SelectedItem.Text
         Session("IdaraCode") = CobIdaraCode.SelectedItem.Value
-        Session("IdaraName") = CobIdaraCode.SelectedItem.Text.ToString
+        Session("IdaraName") = CobIdaraCode.SelectedItem.Text
         Session("SchoolCode") = CobSchoolCode.SelectedItem.Value
-        Session("SchoolName") = CobSchoolCode.SelectedItem.Text.ToString
+        Session("SchoolName") = CobSchoolCode.SelectedItem.Text
 
 
-        Session("StudentName") = TxtName.Text.ToString
+        Session("StudentName") = TxtName.Text
         ' Only one button is expected to be checked, so the last checked one wins. If none is
         ' checked, SpecialEdu keeps whatever the session already held.
         If RbtSpecialEdu1.Checked = True Then

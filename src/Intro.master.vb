@@ -47,7 +47,7 @@ Partial Public Class intro
             SqlCommand = New SqlCommand()
             SqlCommand.Connection = SqlConn
             SqlCommand.CommandText = SqlQuery
-            SqlCommand.Parameters.AddWithValue("@UserName", TxtUserName.Text.ToString())
+            SqlCommand.Parameters.AddWithValue("@UserName", TxtUserName.Text)
             SqlDataReader = SqlCommand.ExecuteReader()
             Dim Matched As Boolean = False
             While Not Matched AndAlso SqlDataReader.Read()

@@ -42,12 +42,12 @@ Public Class Register
         ' SelectedItem is Nothing when a list has no items, which throws here before anything is
         ' saved.
         Session("MudCode") = CobMudCode.SelectedItem.Value
-        Session("MudName") = CobMudCode.SelectedItem.Text.ToString
+        Session("MudName") = CobMudCode.SelectedItem.Text
         Session("IdaraCode") = CobIdaraCode.SelectedItem.Value
-        Session("IdaraName") = CobIdaraCode.SelectedItem.Text.ToString
+        Session("IdaraName") = CobIdaraCode.SelectedItem.Text
         Session("SchoolCode") = CobSchoolCode.SelectedItem.Value
-        Session("SchoolName") = CobSchoolCode.SelectedItem.Text.ToString
-        Session("StudentName") = TxtName.Text.ToString
+        Session("SchoolName") = CobSchoolCode.SelectedItem.Text
+        Session("StudentName") = TxtName.Text
         ' The checks run in order, so if more than one button reads checked, the highest number
         ' wins. If none is checked, any earlier SpecialEdu value in the session is kept, or DBNull
         ' is sent when the key is absent.

@@ -52,7 +52,7 @@ Public Class About
         SqlCommand = New SqlCommand
         SqlCommand.Connection = SqlConn
         SqlCommand.CommandText = SqlQuery
-        SqlCommand.Parameters.AddWithValue("@UserName", TxtUserName.Text.ToString)
+        SqlCommand.Parameters.AddWithValue("@UserName", TxtUserName.Text)
         SqlDataReader = SqlCommand.ExecuteReader
         If SqlDataReader.HasRows = True Then
             SqlDataReader.Read()
@@ -94,23 +94,23 @@ Public Class About
             Session("SqlQuery") = SqlQuery
             SqlCommand.CommandText = SqlQuery
             SqlCommand.Parameters.Clear()
-            SqlCommand.Parameters.AddWithValue("@StudentName", Me.TxtName.Text.ToString)
-            SqlCommand.Parameters.AddWithValue("@MudName", Me.CobMudCode.SelectedItem.Text.ToString)
-            SqlCommand.Parameters.AddWithValue("@SchoolName", Me.CobSchoolCode.SelectedItem.Text.ToString)
-            SqlCommand.Parameters.AddWithValue("@IdaraName", Me.CobIdaraCode.SelectedItem.Text.ToString)
-            SqlCommand.Parameters.AddWithValue("@UserName", Me.TxtUserName.Text.ToString)
+            SqlCommand.Parameters.AddWithValue("@StudentName", Me.TxtName.Text)
+            SqlCommand.Parameters.AddWithValue("@MudName", Me.CobMudCode.SelectedItem.Text)
+            SqlCommand.Parameters.AddWithValue("@SchoolName", Me.CobSchoolCode.SelectedItem.Text)
+            SqlCommand.Parameters.AddWithValue("@IdaraName", Me.CobIdaraCode.SelectedItem.Text)
+            SqlCommand.Parameters.AddWithValue("@UserName", Me.TxtUserName.Text)
             ' Only salted hashes are stored; the log-in below looks for this same hash.
-            Dim StrPasswordHash As String = HashPassword(Me.TxtPassword.Text.ToString)
+            Dim StrPasswordHash As String = HashPassword(Me.TxtPassword.Text)
             SqlCommand.Parameters.AddWithValue("@Password", StrPasswordHash)
-            SqlCommand.Parameters.AddWithValue("@RePassword", HashPassword(Me.TxtRe_EnterPassword.Text.ToString))
-            SqlCommand.Parameters.AddWithValue("@Email", Me.TxtEMail.Text.ToString)
+            SqlCommand.Parameters.AddWithValue("@RePassword", HashPassword(Me.TxtRe_EnterPassword.Text))
+            SqlCommand.Parameters.AddWithValue("@Email", Me.TxtEMail.Text)
             SqlCommand.ExecuteNonQuery()
 
             SqlQuery = "SELECT UserName, Password, StudentName, StudentCode FROM StudentID WHERE (UserName = @UserName and Password = @Password)"
             SqlCommand = New SqlCommand
             SqlCommand.Connection = SqlConn
             SqlCommand.CommandText = SqlQuery
-            SqlCommand.Parameters.AddWithValue("@UserName", TxtUserName.Text.ToString)
+            SqlCommand.Parameters.AddWithValue("@UserName", TxtUserName.Text)
             SqlCommand.Parameters.AddWithValue("@Password", StrPasswordHash)
             SqlDataReader = SqlCommand.ExecuteReader
             If SqlDataReader.HasRows = True Then
