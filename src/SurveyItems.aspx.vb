@@ -289,9 +289,9 @@ Public Class SurveyItems
         ' example, results 12, 8 and 4 give 24, shown as 50%, 33% and 17%. Three equal results
         ' show 33% each, so the shown values need not add to 100. Because this is a Double, a
         ' total of 0 gives NaN instead of throwing.
-        Dim IntCountTotal As Double = 0
+        Dim DblCountTotal As Double = 0
         For Each DataRow As DataRow In Sql_DataTable.Rows
-            IntCountTotal = IntCountTotal + DataRow("Domain_Result")
+            DblCountTotal = DblCountTotal + DataRow("Domain_Result")
         Next
         Dim IntSecondSpecial As Integer = 0
 
@@ -301,7 +301,7 @@ Public Class SurveyItems
             ' Only the first row gets the trait list and the check against the chosen specialty,
             ' in ResultText1. Later rows go to ResultText2.
             If IntSecondSpecial = 0 Then
-                Session("ResultText1") = Session("ResultText1") & DataRow("DomainText") & " والتخصص الذى يتناسب معه هو </span><span style='font-size:18px; font-weight:bold; color:Red;'>" & DataRow("SpecialStudy") & " بنسبة " & Math.Round((DataRow("Domain_Result") / IntCountTotal) * 100, 0) & "%</span></p>"
+                Session("ResultText1") = Session("ResultText1") & DataRow("DomainText") & " والتخصص الذى يتناسب معه هو </span><span style='font-size:18px; font-weight:bold; color:Red;'>" & DataRow("SpecialStudy") & " بنسبة " & Math.Round((DataRow("Domain_Result") / DblCountTotal) * 100, 0) & "%</span></p>"
 
 
                 Session("ResultText1") = Session("ResultText1") & "<span style='font-size:18px; font-weight:bold; color:blue;'>وذلك لتمتعك بالصفات التاليه</span></p><p>"
@@ -329,7 +329,7 @@ Public Class SurveyItems
                     Session("ResultText1") = Session("ResultText1") & "<p><span style='font-size:16px; font-weight:bold; color:green;'> وهذا لايتفق مع التخصص الذى تريد أن تلتحق به وهو </span><span style='font-size:18px; font-weight:bold; color:Red;'>" & StrStudentSpecialty & "</span></p>"
                 End If
             Else
-                Session("ResultText2") = Session("ResultText2") & "<p><span style='font-size:16px; font-weight:bold; color:Black;'> ثم يليه الذكاء " & DataRow("DomainText") & " والتخصص الذى يتناسب معه هو </span><span style='font-size:18px; font-weight:bold; color:Red;'>" & DataRow("SpecialStudy") & " بنسبة " & Math.Round((DataRow("Domain_Result") / IntCountTotal) * 100) & "%</span></p>"
+                Session("ResultText2") = Session("ResultText2") & "<p><span style='font-size:16px; font-weight:bold; color:Black;'> ثم يليه الذكاء " & DataRow("DomainText") & " والتخصص الذى يتناسب معه هو </span><span style='font-size:18px; font-weight:bold; color:Red;'>" & DataRow("SpecialStudy") & " بنسبة " & Math.Round((DataRow("Domain_Result") / DblCountTotal) * 100) & "%</span></p>"
 
             End If
             IntSecondSpecial = IntSecondSpecial + 1
@@ -347,7 +347,7 @@ Public Class SurveyItems
 
     End Sub
     Public Sub InsertResult(ByVal StrSqlQuery As String)
-        SqlCommand.CommandText = SqlQuery
+        SqlCommand.CommandText = StrSqlQuery
         SqlCommand.ExecuteNonQuery()
     End Sub
 
