@@ -4,12 +4,13 @@
 ''' </summary>
 Public Module PasswordHash
     Private Const SaltSize As Integer = 16
+    Private Const HashSize As Integer = 16
     Private Const Iterations As Integer = 10000
 
     ''' <summary>The text to store for a password, with a new salt.</summary>
     Public Function HashPassword(ByVal Password As String) As String
         Using Pbkdf2 As New System.Security.Cryptography.Rfc2898DeriveBytes(Password, SaltSize, Iterations)
-            Return Convert.ToBase64String(Pbkdf2.Salt.Concat(Pbkdf2.GetBytes(SaltSize)).ToArray)
+            Return Convert.ToBase64String(Pbkdf2.Salt.Concat(Pbkdf2.GetBytes(HashSize)).ToArray)
         End Using
     End Function
 
@@ -19,7 +20,7 @@ Public Module PasswordHash
         If Stored.Length <> 44 Then Return False
         Dim Bytes As Byte() = Convert.FromBase64String(Stored)
         Using Pbkdf2 As New System.Security.Cryptography.Rfc2898DeriveBytes(Password, Bytes.Take(SaltSize).ToArray, Iterations)
-            Return Pbkdf2.GetBytes(SaltSize).SequenceEqual(Bytes.Skip(SaltSize))
+            Return Pbkdf2.GetBytes(HashSize).SequenceEqual(Bytes.Skip(SaltSize))
         End Using
     End Function
 End Module
